@@ -349,8 +349,8 @@ generalError:
 
     Private Function DisplayName(ByVal strFile As String) As String
         Dim strTemp As String
-        ' InStrRev returns 0 when there is no backslash, so the whole string is returned.
-        strTemp = Mid(strFile, InStrRev(strFile, "\") + 1)
+        ' InStrRev returns 0 when there is no directory separator, so the whole string is returned.
+        strTemp = Mid(strFile, InStrRev(strFile, Path.DirectorySeparatorChar) + 1)
         Return strTemp
     End Function
 
@@ -436,7 +436,7 @@ generalError:
             Dim ptr As IntPtr = gc.AddrOfPinnedObject
 
             Dim encerr As Integer
-            encerr = BassWMA.BASS_WMA_EncodeWrite(bitrate, ptr.ToInt32, buf.Length)
+            encerr = BassWMA.BASS_WMA_EncodeWrite(bitrate, ptr, buf.Length)
             gc.Free()
             ' Lets the form repaint the progress bar and status while the loop runs on the UI
             ' thread.

@@ -1,0 +1,5 @@
+Namespace Un4seen.BassLib21
+Public Class BassEnc
+
+End Class
+End Namespace
