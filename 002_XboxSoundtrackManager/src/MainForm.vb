@@ -106,7 +106,7 @@ Public Class MainForm
         MenuButtons(True)
         pnlStatus3.Text = "Connected"
 
-        frmConnect.Dispose()
+        frmConnect.Close()
 
         DB.Fill(tvXbox)
         lvXbox.Items.Clear()
