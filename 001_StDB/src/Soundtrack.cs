@@ -288,7 +288,7 @@ namespace StDB
 			}
 			
 			if (!db.Groups.Contains (this) || Count != 0 && Count % 6 == 0) {
-				groupIds[groupCount] = db.Groups.Add (this);
+				groupIds[Count / 6] = db.Groups.Add (this);
 				groupCount++;
 			}
 			song.Soundtrack = this;
