@@ -36,6 +36,8 @@ Public Class ConnectForm
                         txtIP.Text = .Value
                 End Select
             Loop
+            ' Closing the file lets WriteSettings overwrite it after the connect.
+            .Close()
 
 
         End With
