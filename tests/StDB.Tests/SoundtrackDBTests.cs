@@ -11,8 +11,10 @@ namespace StDB.Tests
 			using (XboxStandIn standIn = new XboxStandIn ()) {
 				Xbox xbox = new Xbox ("127.0.0.1", "xbox", "xbox", standIn.Port);
 				SoundtrackDB db = new SoundtrackDB (xbox);
+				// A console with no music folder yet gives an empty list.
 				db.Open (xbox);
-				Assert.Equal (0, db.Count);
+				Assert.Empty (db);
+				Assert.Equal (Dashboard.EvoXorMXM, xbox.Dashboard);
 
 				Soundtrack rock = db.Add ("Rock");
 				for (int i = 0; i < 7; i++) {
@@ -46,15 +48,21 @@ namespace StDB.Tests
 		}
 
 		[Fact]
-		public void ConsoleWithoutMusicFolderOpensEmpty ()
+		public void FailedUploadEndsAsFailedTransfer ()
 		{
 			using (XboxStandIn standIn = new XboxStandIn ()) {
 				Xbox xbox = new Xbox ("127.0.0.1", "xbox", "xbox", standIn.Port);
-				SoundtrackDB db = new SoundtrackDB (xbox);
-				db.Open (xbox);
-				Assert.Equal (0, db.Count);
-				Assert.True (xbox.IsConnected);
-				Assert.Equal (Dashboard.EvoXorMXM, xbox.Dashboard);
+				xbox.Connect ();
+				XboxEventArgs result = null;
+				xbox.OnTransferComplete += (sender, e) => result = e;
+
+				xbox.Upload (new MemoryStream (new byte[10]), "missing/00000000.wma");
+				Assert.True (result.Failed);
+				Assert.IsType<EnterpriseDT.Net.Ftp.FTPException> (result.Exception);
+
+				xbox.Upload (new MemoryStream (new byte[10]), "e/00000000.wma");
+				Assert.False (result.Failed);
+				Assert.Equal (10, new FileInfo (Path.Combine (standIn.Root, "e", "00000000.wma")).Length);
 			}
 		}
 	}

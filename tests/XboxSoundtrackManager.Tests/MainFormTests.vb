@@ -130,10 +130,26 @@ Public Class MainFormTests
             AddSoundtrack(form, "Rock")
             SelectFolder(form, folder)
             form.lvPC.Items(0).Selected = True
+
+            ' With the root selected there is no soundtrack to add to.
+            form.tvXbox.SelectedNode = form.tvXbox.Nodes(0)
+            Dim blnMessage As Boolean = False
+            WhenDialogOpens(Sub(message)
+                                blnMessage = True
+                                ClickButton(message, "OK")
+                            End Sub)
+            form.mnuPUpload.PerformClick()
+            Assert.True(blnMessage)
+            Assert.Equal("", form.lvPC.Items(0).SubItems(1).Text)
+
+            SelectSoundtrack(form, "Rock")
             form.mnuPUpload.PerformClick()
 
             Dim stdb As String = Path.Combine(standIn.Music, "st.db")
             WaitFor(Function() form.mnuPUpload.Enabled AndAlso SongsIn(stdb) = 1)
+            form.tvXbox.SelectedNode = form.tvXbox.Nodes(0)
+            Assert.Empty(form.lvXbox.Items)
+            SelectSoundtrack(form, "Rock")
             Assert.Equal("Tune 0:03", form.lvXbox.Items(0).Text & " " & form.lvXbox.Items(0).SubItems(1).Text)
             Dim wma As String = Path.Combine(standIn.Music, "0000", "00000000.wma")
             Assert.Equal(&H75B22630, BitConverter.ToInt32(File.ReadAllBytes(wma), 0)) ' the ASF header's GUID
