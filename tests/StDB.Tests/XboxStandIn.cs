@@ -16,13 +16,19 @@ namespace StDB.Tests
 		public readonly int Port;
 		private readonly Process server;
 
-		public XboxStandIn ()
+		/// <summary>A port on this machine that nothing listens on.</summary>
+		public static int FreePort ()
 		{
 			TcpListener listener = new TcpListener (IPAddress.Loopback, 0);
 			listener.Start ();
-			Port = ((IPEndPoint) listener.LocalEndpoint).Port;
+			int port = ((IPEndPoint) listener.LocalEndpoint).Port;
 			listener.Stop ();
+			return port;
+		}
 
+		public XboxStandIn ()
+		{
+			Port = FreePort ();
 			string dir = AppDomain.CurrentDomain.BaseDirectory;
 			while (!File.Exists (Path.Combine (dir, "stubs", "xbox-ftp"))) {
 				dir = Path.GetDirectoryName (dir);

@@ -37,6 +37,20 @@ Module Driver
         tmrAnswer.Start()
     End Sub
 
+    ''' <summary>
+    ''' Clicks OK on the next message box other than skip; Seen tells whether one opened.
+    ''' </summary>
+    Public Class MessageWatch
+        Public Seen As Boolean
+
+        Public Sub New(Optional ByVal skip As Form = Nothing)
+            WhenDialogOpens(Sub(message)
+                                Seen = True
+                                ClickButton(message, "OK")
+                            End Sub, skip)
+        End Sub
+    End Class
+
     Public Sub ClickButton(ByVal dialog As Form, ByVal text As String)
         dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = text).PerformClick()
     End Sub

@@ -8,14 +8,10 @@ Public Class MainFormTests
     <Fact>
     Public Sub StartShowsDisclaimerOnceAndDisconnectedMenus()
         File.Delete(Settings)
-        Dim blnDisclaimer As Boolean = False
-        WhenDialogOpens(Sub(dialog)
-                            blnDisclaimer = True
-                            ClickButton(dialog, "OK")
-                        End Sub)
+        Dim disclaimer As New MessageWatch
         Using form As New MainForm
             form.Show()
-            Assert.True(blnDisclaimer)
+            Assert.True(disclaimer.Seen)
             Assert.True(Directory.Exists(Path.Combine(Application.StartupPath, "temp")))
             Assert.True(form.mnuCConnect.Enabled)
             Assert.False(form.mnuCDisconnect.Enabled Or form.mnuPUpload.Enabled Or form.mnuSoundtrack.Enabled)
@@ -98,24 +94,17 @@ Public Class MainFormTests
     <Fact>
     Public Sub RefusedConnectionShowsMessageAndStaysDisconnected()
         Using form As MainForm = NewMainForm()
-            Dim blnMessage As Boolean = False
-            Dim port As Integer
-            Using standIn As New XboxStandIn
-                port = standIn.Port
-            End Using
+            Dim message As MessageWatch = Nothing
             WhenDialogOpens(
                 Sub(dialog)
-                    WhenDialogOpens(Sub(message)
-                                        blnMessage = True
-                                        ClickButton(message, "OK")
-                                    End Sub, dialog)
+                    message = New MessageWatch(dialog)
                     CType(dialog, ConnectForm).txtIP.Text = "127.0.0.1"
-                    CType(dialog, ConnectForm).txtPort.Text = CStr(port)
+                    CType(dialog, ConnectForm).txtPort.Text = CStr(XboxStandIn.FreePort())
                     CType(dialog, ConnectForm).buttonConnect.PerformClick()
                     dialog.Close()
                 End Sub)
             form.mnuCConnect.PerformClick()
-            Assert.True(blnMessage)
+            Assert.True(message.Seen)
             Assert.True(form.mnuCConnect.Enabled)
             Assert.Equal("Disconnected", form.pnlStatus3.Text)
         End Using
@@ -133,13 +122,9 @@ Public Class MainFormTests
 
             ' With the root selected there is no soundtrack to add to.
             form.tvXbox.SelectedNode = form.tvXbox.Nodes(0)
-            Dim blnMessage As Boolean = False
-            WhenDialogOpens(Sub(message)
-                                blnMessage = True
-                                ClickButton(message, "OK")
-                            End Sub)
+            Dim message As New MessageWatch
             form.mnuPUpload.PerformClick()
-            Assert.True(blnMessage)
+            Assert.True(message.Seen)
             Assert.Equal("", form.lvPC.Items(0).SubItems(1).Text)
 
             SelectSoundtrack(form, "Rock")
