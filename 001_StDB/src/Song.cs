@@ -1,3 +1,4 @@
+using System;
 using System.Text;
 using System.IO;
 using System.Windows.Forms;
@@ -87,7 +88,8 @@ namespace StDB
 		}
 		/// <summary>
 		/// Starts the upload on a new thread and returns at once; the stream is closed when the
-		/// transfer ends or fails.
+		/// transfer ends or fails. Uploads wait for each other, and a failure is raised as a
+		/// failed TransferComplete event.
 		/// </summary>
 		public void Upload (Stream local)
 		{
@@ -104,9 +106,13 @@ namespace StDB
 			Xbox xbox = soundtrack.Db.Xbox;
 
 			try {
-				soundtrack.Browse ();
+				lock (xbox) {
+					soundtrack.Browse ();
 
-				xbox.Upload (local, Filename);
+					xbox.Upload (local, Filename);
+				}
+			} catch (Exception ex) {
+				xbox.ClientTransferComplete (this, new XboxEventArgs (true, ex));
 			} finally {
 				local.Close ();
 				local = null;

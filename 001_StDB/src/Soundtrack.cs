@@ -143,6 +143,8 @@ namespace StDB
 		{
 			Name = name;
 			magic = SoundtrackMagic;
+			// The database takes the first group when it adds a new soundtrack.
+			groupCount = 1;
 		}
 
 		internal Soundtrack (BinaryReader reader)
@@ -269,14 +271,15 @@ namespace StDB
 		}
 		/// <summary>
 		/// Needs Db set first. A new group slot is taken when the soundtrack has no group yet and
-		/// before every seventh, thirteenth and later song.
+		/// before every seventh, thirteenth and later song, unless the soundtrack kept that group
+		/// from before songs were removed.
 		/// </summary>
 		public int Add (Song song)
 		{
 			if (song == null) {
 				throw new ArgumentNullException ("song");
 			}
-			if (count == MaxSongCount) {
+			if (Count == MaxSongCount) {
 				throw new ArgumentException ("Soundtrack is full.", "song");
 			}
 			
@@ -287,7 +290,7 @@ namespace StDB
 				this.totalTime += song.Time;
 			}
 			
-			if (!db.Groups.Contains (this) || Count != 0 && Count % 6 == 0) {
+			if (!db.Groups.Contains (this) || Count != 0 && Count % 6 == 0 && Count / 6 >= groupCount) {
 				groupIds[Count / 6] = db.Groups.Add (this);
 				groupCount++;
 			}
@@ -295,12 +298,13 @@ namespace StDB
 			return List.Add (song);
 		}
 		/// <summary>
-		/// Only the total time goes down; the stored count and the groups keep their size.
+		/// The total time and the stored count go down; the groups keep their size.
 		/// </summary>
 		public void Remove (Song song)
 		{
 			totalTime -= song.Time;
 			List.Remove (song);
+			count--;
 		}
 
 		public int IndexOf (Song song)

@@ -112,9 +112,12 @@ namespace StDB
 		public void Open (string path)
 		{
 			stream = new FileStream (path, FileMode.Open);
-			Open ();
-			stream.Close ();
-			stream = null;
+			try {
+				Open ();
+			} finally {
+				stream.Close ();
+				stream = null;
+			}
 		}
 		/// <summary>
 		/// FTP errors from the music folder or st.db are written to the console and leave the
@@ -241,14 +244,15 @@ namespace StDB
 		}
 		/// <summary>
 		/// A soundtrack counts as new only when the stored count equals the list size, which is
-		/// true after loading, so loaded ones get no new id and no remote folder.
+		/// true after loading, so loaded ones get no new id and no remote folder. Without a console
+		/// no remote folder is made.
 		/// </summary>
 		public int Add (Soundtrack soundtrack)
 		{
 			if (soundtrack == null) {
 				throw new ArgumentNullException ("soundtrack");
 			}
-			if (count == MaxSoundtrackCount) {
+			if (Count == MaxSoundtrackCount) {
 				throw new ArgumentException ("Soundtrack limit reached.", "soundtrack");
 			}
 
@@ -257,8 +261,10 @@ namespace StDB
 				count++;
 				soundtrack.Id = nextId++;
 				soundtrack.GroupIds[0] = groups.Add (soundtrack);
-				Browse ();
-				xbox.MkDir (soundtrack.Path);
+				if (xbox != null) {
+					Browse ();
+					xbox.MkDir (soundtrack.Path);
+				}
 			}
 			soundtrack.Db = this;
 			r = base.List.Add (soundtrack);

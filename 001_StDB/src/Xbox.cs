@@ -125,8 +125,9 @@ namespace StDB
 		}
 
 		/// <summary>
-		/// StrictReturnCodes is turned off only after login. The dashboard is then found from the
-		/// SYST reply, followed by a short pause.
+		/// StrictReturnCodes is turned off only after login, and every transfer is binary. The
+		/// dashboard is then found from the SYST reply, followed by a short pause. A failed login
+		/// closes the connection again.
 		/// </summary>
 		public void Connect ()
 		{
@@ -134,8 +135,15 @@ namespace StDB
 			client.BytesTransferred += new BytesTransferredHandler (ClientBytesTransferred);
 			client.TransferComplete += new EventHandler (ClientTransferComplete);
 			client.TransferStarted += new EventHandler (ClientTransferStarted);
-			client.Login (username, password);
+			try {
+				client.Login (username, password);
+			} catch (FTPException) {
+				client.QuitImmediately ();
+				client = null;
+				throw;
+			}
 			client.StrictReturnCodes = false;
+			client.TransferType = FTPTransferType.BINARY;
 
 			FindDashboard ();
 			Thread.Sleep (500);
@@ -148,7 +156,7 @@ namespace StDB
 
 		public void Upload (string local)
 		{
-			string remote = local.Substring (local.IndexOf ("\\"));
+			string remote = local.Substring (Math.Max (local.IndexOf ("\\"), 0));
 			client.Put (local, remote);
 		}
 		public void Upload (string local, string remote)
@@ -254,7 +262,7 @@ namespace StDB
 		/// A failed upload passes its own XboxEventArgs on to listeners; any other event gets a new
 		/// success argument.
 		/// </summary>
-		private void ClientTransferComplete (object sender, EventArgs e)
+		internal void ClientTransferComplete (object sender, EventArgs e)
 		{
 			inProgress = false;
 			if (OnTransferComplete != null) {

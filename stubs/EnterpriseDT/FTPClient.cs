@@ -43,7 +43,7 @@ namespace EnterpriseDT.Net.Ftp
 	{
 		private FtpClient client;
 		private FTPConnectMode connectMode = FTPConnectMode.PASV;
-		private FTPTransferType transferType = FTPTransferType.BINARY;
+		private FTPTransferType transferType;
 
 		public event EventHandler TransferStarted;
 		public event BytesTransferredHandler BytesTransferred;
@@ -54,6 +54,8 @@ namespace EnterpriseDT.Net.Ftp
 			client = new FtpClient (address.ToString (), port);
 			client.Config.DataConnectionType = FtpDataConnectionType.PASV;
 			client.LegacyLogger = (level, text) => Logger.Log (text);
+			// Transfers start in text mode until the caller asks for binary.
+			TransferType = FTPTransferType.ASCII;
 		}
 
 		public bool StrictReturnCodes { get; set; }
