@@ -12,7 +12,13 @@ Public Class ConnectForm
     End Sub
 
     Private Sub buttonConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonConnect.Click
-        PublicShit.frmMain.Connect(Trim(txtIP.Text), CInt(Trim(txtPort.Text)), "xbox", "xbox")
+        Dim intPort As Integer
+        ' A port box that holds no number shows a message instead of connecting.
+        If Not Integer.TryParse(Trim(txtPort.Text), intPort) Then
+            MsgBox("Please enter a port number.")
+            Exit Sub
+        End If
+        PublicShit.frmMain.Connect(Trim(txtIP.Text), intPort, "xbox", "xbox")
     End Sub
 
     Private Sub ConnectForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

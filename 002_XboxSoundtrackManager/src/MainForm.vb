@@ -103,6 +103,12 @@ Public Class MainForm
         DB = New StDB.SoundtrackDB(xboxDevice)
         DB.Open(xboxDevice)
 
+        ' The handlers are attached after DB.Open, so transfers made while opening never reach
+        ' them, and before anything else can fail while the menus show connected.
+        AddHandler xboxDevice.OnTransferStarted, AddressOf Me.XboxTransferStarted
+        AddHandler xboxDevice.OnTransferProgress, AddressOf Me.XboxTransferProgress
+        AddHandler xboxDevice.OnTransferComplete, AddressOf Me.XboxTransferComplete
+
         MenuButtons(True)
         pnlStatus3.Text = "Connected"
 
@@ -122,12 +128,6 @@ Public Class MainForm
 
         ' Overwrites the settings file with only the latest address.
         WriteSettings(strIP)
-
-        ' The handlers are attached after DB.Open, so transfers made while opening never reach
-        ' them.
-        AddHandler xboxDevice.OnTransferStarted, AddressOf Me.XboxTransferStarted
-        AddHandler xboxDevice.OnTransferProgress, AddressOf Me.XboxTransferProgress
-        AddHandler xboxDevice.OnTransferComplete, AddressOf Me.XboxTransferComplete
 
         Return
 
@@ -400,10 +400,20 @@ generalError:
         strm = Bass.BASS_StreamCreateFile(False, sqiItem.ListViewItem.Tag, 0, 0, Bass.StreamCreateFile.BASS_STREAM_DECODE)
         Dim bitrate As Integer
         ' Opens the encoder at 44100 Hz in stereo, writing to the song's temp file. The result is
-        ' the encoder handle, and zero means encoding could not start.
-        bitrate = BassWMA.BASS_WMA_EncodeOpenFile(44100, 2, 65536, sqiItem.Bitrate, sqiItem.OutputFile)
+        ' the encoder handle, and zero means encoding could not start. A file that can't be
+        ' decoded opens no encoder.
+        If strm <> 0 Then
+            bitrate = BassWMA.BASS_WMA_EncodeOpenFile(44100, 2, 65536, sqiItem.Bitrate, sqiItem.OutputFile)
+        End If
         If bitrate = 0 Then
             MsgBox("Failed to initialize encoding engine.", MsgBoxStyle.OKOnly)
+            ' The song fails, and the queue goes on as after a finished upload.
+            sqiItem.ListViewItem.SubItems(1).Text = "Failed"
+            If songQueue.Count > 0 Then
+                ConvertToWMA(CType(songQueue.Dequeue, SongQueueItem))
+            Else
+                QueueIsEmpty()
+            End If
             Exit Sub
         End If
 

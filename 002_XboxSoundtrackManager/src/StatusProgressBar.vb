@@ -44,8 +44,8 @@ Public Class StatusProgressBar
             .Left = intR.Left + Margin
             .Top = intR.Top + Margin
             .Height = intR.Bottom - intR.Top - 2 * Margin
-            ' For a 100x20 panel with Margin 2: height 16, width 92.
-            .Width = intR.Right - intR.Left - 4 * Margin
+            ' For a 100x20 panel with Margin 2: height 16, width 96.
+            .Width = intR.Right - intR.Left - 2 * Margin
         End With
     End Sub
 

@@ -92,42 +92,70 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub RefusedConnectionShowsMessageAndStaysDisconnected()
-        Using form As MainForm = NewMainForm()
-            Dim message As MessageWatch = Nothing
-            WhenDialogOpens(
-                Sub(dialog)
-                    message = New MessageWatch(dialog)
-                    CType(dialog, ConnectForm).txtIP.Text = "127.0.0.1"
-                    CType(dialog, ConnectForm).txtPort.Text = CStr(XboxStandIn.FreePort())
-                    CType(dialog, ConnectForm).buttonConnect.PerformClick()
-                    dialog.Close()
-                End Sub)
-            form.mnuCConnect.PerformClick()
-            Assert.True(message.Seen)
-            Assert.True(form.mnuCConnect.Enabled)
-            Assert.Equal("Disconnected", form.pnlStatus3.Text)
+    Public Sub FailedConnectionsShowTheirMessage()
+        Using standIn As New XboxStandIn, form As MainForm = NewMainForm()
+            ' A port box left blank, and a port that nothing listens on.
+            For Each port As String In {"", CStr(XboxStandIn.FreePort())}
+                Assert.True(ConnectShowsMessage(form, port))
+                Assert.True(form.mnuCConnect.Enabled)
+                Assert.Equal("Disconnected", form.pnlStatus3.Text)
+            Next
+
+            ' Settings.xml can't be written: connected all the same, and transfers reach the form.
+            File.Delete(Settings)
+            Directory.CreateDirectory(Settings)
+            Assert.True(ConnectShowsMessage(form, CStr(standIn.Port)))
+            Directory.Delete(Settings)
+            Assert.Equal("Connected", form.pnlStatus3.Text)
+            AddSoundtrack(form, "Rock")
+            Assert.Equal("Ready", form.pnlStatus1.Text)
         End Using
     End Sub
+
+    Private Function ConnectShowsMessage(ByVal form As MainForm, ByVal port As String) As Boolean
+        Dim message As MessageWatch = Nothing
+        WhenDialogOpens(
+            Sub(dialog)
+                message = New MessageWatch(dialog)
+                CType(dialog, ConnectForm).txtIP.Text = "127.0.0.1"
+                CType(dialog, ConnectForm).txtPort.Text = port
+                CType(dialog, ConnectForm).buttonConnect.PerformClick()
+                dialog.Close()
+            End Sub)
+        form.mnuCConnect.PerformClick()
+        Return message.Seen
+    End Function
 
     <Fact>
     Public Sub UploadConvertsSongToWmaOnTheConsole()
         Dim folder As String = NewFolder()
         Process.Start("ffmpeg", "-v error -f lavfi -i sine=duration=3 -b:a 64k " & Path.Combine(folder, "Tune.mp3")).WaitForExit()
+        File.WriteAllText(Path.Combine(folder, "Broken.mp3"), "not music")
         Using standIn As New XboxStandIn, form As MainForm = NewMainForm()
             Connect(form, standIn.Port, "127.0.0.1")
             AddSoundtrack(form, "Rock")
             SelectFolder(form, folder)
-            form.lvPC.Items(0).Selected = True
+            Dim broken As ListViewItem = form.lvPC.Items.Cast(Of ListViewItem)().First(Function(item) item.Text = "Broken.mp3")
+            broken.Selected = True
 
             ' With the root selected there is no soundtrack to add to.
             form.tvXbox.SelectedNode = form.tvXbox.Nodes(0)
             Dim message As New MessageWatch
             form.mnuPUpload.PerformClick()
             Assert.True(message.Seen)
-            Assert.Equal("", form.lvPC.Items(0).SubItems(1).Text)
+            Assert.Equal("", broken.SubItems(1).Text)
 
+            ' A file that can't be converted shows a message, and the queue still ends.
             SelectSoundtrack(form, "Rock")
+            Dim nameWidth As Integer = form.lvPC.Columns(0).Width
+            message = New MessageWatch
+            form.mnuPUpload.PerformClick()
+            Assert.True(message.Seen)
+            Assert.True(form.mnuPUpload.Enabled)
+            Assert.Equal(nameWidth, form.lvPC.Columns(0).Width)
+
+            broken.Selected = False
+            form.lvPC.Items.Cast(Of ListViewItem)().First(Function(item) item.Text = "Tune.mp3").Selected = True
             form.mnuPUpload.PerformClick()
 
             Dim stdb As String = Path.Combine(standIn.Music, "st.db")

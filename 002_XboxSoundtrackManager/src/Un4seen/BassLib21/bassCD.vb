@@ -221,8 +221,8 @@ Public Class BassCD
     End Function
 
     ''' <summary>
-    ''' Inverse of GetDriveLetter. An empty string or Nothing returns -1; for example "E:" returns
-    ''' 4.
+    ''' Inverse of GetDriveLetter. An empty string, Nothing or anything but a drive letter and colon
+    ''' returns -1; for example "E:" returns 4.
     ''' </summary>
     Public Function GetDriveNumber(ByVal inData As String) As Integer
         If (inData = "") Then
@@ -307,11 +307,10 @@ Public Class BassCD
         If (l_Data = "Y:") Then
             Return (24)
         End If
-        ' Input matching none of these, such as "D" or "D:\", falls through and returns 0, the
-        ' same value as "A:".
         If (l_Data = "Z:") Then
             Return (25)
         End If
+        Return (-1)
     End Function
 
 #End Region
