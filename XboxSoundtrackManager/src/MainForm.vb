@@ -348,26 +348,24 @@ generalError:
     End Sub
 
     Private Function DisplayName(ByVal strFile As String) As String
-        Dim strTemp As String
         ' InStrRev returns 0 when there is no directory separator, so the whole string is returned.
-        strTemp = Mid(strFile, InStrRev(strFile, Path.DirectorySeparatorChar) + 1)
-        Return strTemp
+        Return Mid(strFile, InStrRev(strFile, Path.DirectorySeparatorChar) + 1)
     End Function
 
     Private Function FileSize(ByVal strFile As String) As String
-        Dim intFSize As Double = FileLen(strFile)
+        Dim dblFileSize As Double = FileLen(strFile)
         Dim strSize() As String = Split("B|KB|MB|", "|")
         Dim strFinal As String
         Dim intCount As Integer = 0
 
         ' Divides by 1024 until the value is below 1024, counting steps for the unit. For example,
         ' 3,500,000 bytes becomes 3417.97 KB, then 3.34 MB.
-        While intFSize >= 1024
-            intFSize = intFSize / 1024
+        While dblFileSize >= 1024
+            dblFileSize = dblFileSize / 1024
             intCount += 1
         End While
 
-        strFinal = Format(intFSize, "0.00") & " " & strSize(intCount)
+        strFinal = Format(dblFileSize, "0.00") & " " & strSize(intCount)
 
         Return strFinal
     End Function
@@ -382,8 +380,7 @@ generalError:
         ' Bytes per second divided by 125 gives kilobits per second, since 1 kbps is 1000 bits or
         ' 125 bytes each second. For example, 4,000,000 bytes over 250 seconds is 16,000 B/s,
         ' which gives 128kbps.
-        Dim strTemp As String = CStr(CInt((FileLen(strFile) / Bass.BASS_ChannelBytes2Seconds(strm, Bass.BASS_StreamGetLength(strm))) / 125)) & "kbps"
-        Return strTemp
+        Return CStr(CInt((FileLen(strFile) / Bass.BASS_ChannelBytes2Seconds(strm, Bass.BASS_StreamGetLength(strm))) / 125)) & "kbps"
     End Function
 
     Private Sub ConvertToWMA(ByVal sqiItem As SongQueueItem)
@@ -395,17 +392,17 @@ generalError:
         Bass.BASS_Free()
         ' Each queued song frees BASS and initialises it again, because BASS will not initialise
         ' twice without a free in between.
-        BB = Bass.BASS_Init(1, 44100, Bass.Bass_DeviceFlags.Device_Default, CInt(Me.Handle.ToInt32), 0)
+        BassInitialized = Bass.BASS_Init(1, 44100, Bass.Bass_DeviceFlags.Device_Default, Me.Handle.ToInt32, 0)
 
         strm = Bass.BASS_StreamCreateFile(False, sqiItem.ListViewItem.Tag, 0, 0, Bass.StreamCreateFile.BASS_STREAM_DECODE)
-        Dim bitrate As Integer
+        Dim encoder As Integer
         ' Opens the encoder at 44100 Hz in stereo, writing to the song's temp file. The result is
         ' the encoder handle, and zero means encoding could not start. A file that can't be
         ' decoded opens no encoder.
         If strm <> 0 Then
-            bitrate = BassWMA.BASS_WMA_EncodeOpenFile(44100, 2, 65536, sqiItem.Bitrate, sqiItem.OutputFile)
+            encoder = BassWMA.BASS_WMA_EncodeOpenFile(44100, 2, 65536, sqiItem.Bitrate, sqiItem.OutputFile)
         End If
-        If bitrate = 0 Then
+        If encoder = 0 Then
             MsgBox("Failed to initialize encoding engine.", MsgBoxStyle.OKOnly)
             ' The song fails, and the queue goes on as after a finished upload.
             sqiItem.ListViewItem.SubItems(1).Text = "Failed"
@@ -417,12 +414,11 @@ generalError:
             Exit Sub
         End If
 
-        Dim intLengthTemp As Integer = CInt(Bass.BASS_ChannelBytes2Seconds(strm, Bass.BASS_StreamGetLength(strm)))
         sqiItem.ListViewItem.SubItems(1).Text = "Converting"
         pnlStatus1.Text = "Converting file to WMA..."
 
         Dim intFileLength As Integer = CInt(Bass.BASS_StreamGetLength(strm))
-        BassWMA.BASS_WMA_EncodeSetTag(bitrate, "", "")
+        BassWMA.BASS_WMA_EncodeSetTag(encoder, "", "")
         ' The bound is an upper index, so the array holds 262,145 bytes.
         Dim buf() As Byte = New Byte(32768 * 8) {}
         prgMain.Maximum = intFileLength
@@ -445,8 +441,7 @@ generalError:
             ' &H80004005 is failed to allocate buffer
             Dim ptr As IntPtr = gc.AddrOfPinnedObject
 
-            Dim encerr As Integer
-            encerr = BassWMA.BASS_WMA_EncodeWrite(bitrate, ptr, buf.Length)
+            BassWMA.BASS_WMA_EncodeWrite(encoder, ptr, buf.Length)
             gc.Free()
             ' Lets the form repaint the progress bar and status while the loop runs on the UI
             ' thread.
@@ -470,7 +465,7 @@ generalError:
         prgMain.Value = 0
 
         ' Closes the encoder before FileLen reads the output size.
-        BassWMA.BASS_WMA_EncodeClose(bitrate)
+        BassWMA.BASS_WMA_EncodeClose(encoder)
 
         ' The WMA size is recorded before the upload starts, because XboxTransferStarted uses it
         ' as the progress bar maximum.
@@ -540,16 +535,16 @@ generalError:
         ' Clear the ListView on the right of previous folder's data
         lvPC.Items.Clear()
 
-        ' Gets the current selected node's full path and sets it to strTemp
-        Dim strTemp As String = ftvPC.GetSelectedNodePath()
+        ' Gets the current selected node's full path and sets it to strFolder
+        Dim strFolder As String = ftvPC.GetSelectedNodePath()
 
-        If strTemp = "" Then
+        If strFolder = "" Then
             Exit Sub
         End If
 
         ' Grab all the files that are .mp3 in this folder and put them
         ' into an array.
-        strMusicFiles = Directory.GetFiles(strTemp, "*.mp3")
+        strMusicFiles = Directory.GetFiles(strFolder, "*.mp3")
 
         ' If there are no files then we stop processing.
         If UBound(strMusicFiles) = -1 Then

@@ -18,7 +18,7 @@ Module PublicShit
     Public BassEnc As New BassEnc
 
     Public strm As Integer = 0
-    Public BB As Bass.BassBool
+    Public BassInitialized As Bass.BassBool
 
     ''' <summary>
     ''' Built once from the executable's folder when the module first initializes.
