@@ -161,9 +161,8 @@ Public Class BassCD
     ''' example 3 gives "D:". -1 and values outside 0-25 return Nothing.
     ''' </summary>
     Public Function GetDriveLetter(ByVal inData As Integer) As String
-        ' Val converts the integer to a Double, so -1 still compares equal here.
-        If Val(inData) <> -1 Then
-            Select Case Val(inData)
+        If inData <> -1 Then
+            Select Case inData
                 Case 0
                     Return ("A:")
                 Case 1
@@ -279,9 +278,7 @@ Public Class BassCD
             Return (15)
         End If
         If (l_Data = "Q:") Then
-            ' This constant equals 16, the number the sequence needs for Q; changing its value
-            ' would also change the result for "Q:".
-            Return BASS_CD_RWFLAG_READDVDR
+            Return (16)
         End If
         If (l_Data = "R:") Then
             Return (17)
