@@ -51,8 +51,8 @@ namespace StDB
 			get { return name; }
 			set {
 				name = value;
-				if (name.Length > 32) {
-					name = name.Substring (0, 32);
+				if (name.Length > SongGroup.MaxSongName) {
+					name = name.Substring (0, SongGroup.MaxSongName);
 				}
 			}
 		}

@@ -14,7 +14,7 @@ Public Class AboutForm
         ' The line break splits the application and DLL versions across the two-line version
         ' label.
         lblVersion.Text = "Application Version " + Application.ProductVersion + vbCrLf
-        lblVersion.Text += "StDB DLL Version 0.7.2"
+        lblVersion.Text += "StDB DLL Version " + StDB.SoundtrackDB.DllVersion
         lblVersion.Refresh()
         lblDisclaimer.Text = "Disclaimer: We can not be held responsible for damaging existing ST.DB files. We " + _
         "recommendthat you start from a clean music folder (/e/tdata/fffe0000/music). This program has been tested" + _
