@@ -355,7 +355,6 @@ generalError:
     Private Function FileSize(ByVal strFile As String) As String
         Dim dblFileSize As Double = FileLen(strFile)
         Dim strSize() As String = Split("B|KB|MB|", "|")
-        Dim strFinal As String
         Dim intCount As Integer = 0
 
         ' Divides by 1024 until the value is below 1024, counting steps for the unit. For example,
@@ -365,9 +364,7 @@ generalError:
             intCount += 1
         End While
 
-        strFinal = Format(dblFileSize, "0.00") & " " & strSize(intCount)
-
-        Return strFinal
+        Return Format(dblFileSize, "0.00") & " " & strSize(intCount)
     End Function
 
     Private Function GetBitrate(ByVal strFile As String) As String

@@ -37,15 +37,15 @@ Public Class StatusProgressBar
     ''' Nothing here reruns this automatically; call it again after the status bar resizes.
     ''' </summary>
     Public Sub Resize()
-        Dim intR As New RECT
-        SendMessage(StatusBar.Handle.ToInt32, SB_GETRECT, Me.Panel, intR)
+        Dim rctPanel As New RECT
+        SendMessage(StatusBar.Handle.ToInt32, SB_GETRECT, Me.Panel, rctPanel)
 
         With Me.ProgressBar
-            .Left = intR.Left + Margin
-            .Top = intR.Top + Margin
-            .Height = intR.Bottom - intR.Top - 2 * Margin
+            .Left = rctPanel.Left + Margin
+            .Top = rctPanel.Top + Margin
+            .Height = rctPanel.Bottom - rctPanel.Top - 2 * Margin
             ' For a 100x20 panel with Margin 2: height 16, width 96.
-            .Width = intR.Right - intR.Left - 2 * Margin
+            .Width = rctPanel.Right - rctPanel.Left - 2 * Margin
         End With
     End Sub
 
